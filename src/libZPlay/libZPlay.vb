@@ -17,6 +17,11 @@ Namespace libZPlay
     Public Delegate Function TCallbackFunc(ByVal objptr As UInt32, ByVal user_data As Integer, ByVal msg As TCallbackMessage, _
                                 ByVal param1 As UInt32, ByVal param2 As UInt32) _
                                 As Integer
+
+    Public Enum TCallbackMessage
+        MsgStreamBufferDoneAsync = 1
+    End Enum
+
     Public Enum TFFTGraphHorizontalScale
         gsLogarithmic = 0
         gsLinear = 1
@@ -145,7 +150,7 @@ Namespace libZPlay
         <FieldOffset(12)> Public millisecond As UInt32
     End Structure
 
-    <StructLayoutAttribute(LayoutKind.Explicit, CharSet:=CharSet.Unicode)> _
+    <StructLayoutAttribute(LayoutKind.Sequential, CharSet:=CharSet.Unicode)> _
     Public Structure TStreamInfo
         <FieldOffset(0)> Public SamplingRate As Integer
         <FieldOffset(4)> Public ChannelNumber As Integer
@@ -158,7 +163,8 @@ Namespace libZPlay
         <FieldOffset(16)> Public Length As TStreamTime
         ''' <summary>
         ''' Length is a TStreamTime of 28 bytes (three UInt32 plus a 16-byte TStreamHMSTime), so it
-        ''' ends at 16 + 28 = 44, where Description starts.
+        ''' ends at 16 + 28 = 44. The layout is sequential, so Description starts there in a 32-bit
+        ''' process and at the next pointer boundary, 48, in a 64-bit one.
         ''' </summary>
         <FieldOffset(44)> Public Description As String
     End Structure
@@ -167,6 +173,12 @@ Namespace libZPlay
     Public Structure TStreamLoadInfo
         <FieldOffset(0)> Public NumberOfBuffers As UInt32
         <FieldOffset(4)> Public NumberOfBytes As UInt32
+    End Structure
+
+    <StructLayoutAttribute(LayoutKind.Explicit)> _
+    Public Structure TStreamStatus
+        <FieldOffset(0)> Public fPlay As Boolean
+        <FieldOffset(4)> Public fPause As Boolean
     End Structure
 
     <StructLayoutAttribute(LayoutKind.Explicit)> _
