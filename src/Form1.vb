@@ -126,11 +126,12 @@ Public Class Form1
         ' handlers that use them.
         SettingsLoad()
 
-        ' Paths are built by concatenation, so the trailing backslash is required. A relative
+        ' Paths are built by concatenation, so the trailing separator is required. A relative
         ' folder resolves against the current working directory.
         If Not AufnahmeDir.EndsWith("\") Then
             AufnahmeDir = AufnahmeDir & "\"
         End If
+        AufnahmeDir = AufnahmeDir.Replace("\"c, Path.DirectorySeparatorChar)    'Mono unter Linux kennt nur "/"
 
         If Not (My.Computer.FileSystem.DirectoryExists(AufnahmeDir)) Then
             My.Computer.FileSystem.CreateDirectory(AufnahmeDir)
@@ -162,33 +163,33 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' KeyValue 76, 77, 79 and 87 are the keys L, M, O and W with Ctrl. KeyPreview on the form lets
-    ''' them arrive while a child control has focus. A format change applies from the next
-    ''' recording, since RecFormat is read only at start.
+    ''' KeyCode L, M, O and W with Ctrl; KeyValue would not do, since under Mono it also carries
+    ''' the Ctrl bit. KeyPreview on the form lets them arrive while a child control has focus. A
+    ''' format change applies from the next recording, since RecFormat is read only at start.
     ''' </summary>
     Private Sub Form1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.Control Then
             'Control-L Line select <-
-            If e.KeyValue = 76 Then
+            If e.KeyCode = Keys.L Then
                 rbnLine.Checked = True
                 e.Handled = True
             End If
 
             'Control-M Mic Select 
-            If e.KeyValue = 77 Then
+            If e.KeyCode = Keys.M Then
                 rbnMic.Checked = True
                 e.Handled = True
             End If
 
             'OGG
-            If e.KeyValue = 79 Then
+            If e.KeyCode = Keys.O Then
                 RecFormat = "ogg"
                 grpAufnahme.Text = "Aufnahme (" & RecFormat & ")"
                 e.Handled = True
             End If
 
             'WAV
-            If e.KeyValue = 87 Then
+            If e.KeyCode = Keys.W Then
                 RecFormat = "wav"
                 grpAufnahme.Text = "Aufnahme (" & RecFormat & ")"
                 e.Handled = True
