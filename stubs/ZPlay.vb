@@ -241,8 +241,9 @@ Namespace libZPlay
         End Function
 
         Public Function PausePlayback() As Boolean
+            Dim Position As Double = PlayPositionMs()
             If Not Playing Then Return False
-            PositionMs = PlayPositionMs()
+            PositionMs = Position
             Playing = False
             Paused = True
             Return True

@@ -72,6 +72,19 @@ Public MustInherit Class FormTest
         Pump(0.2)
     End Sub
 
+    ''' <summary>
+    ''' Starts with 1.5 s of loud input on Mic, then turns voice activation on with a run-on time
+    ''' of 1 s.
+    ''' </summary>
+    Protected Sub StartVoiceActivated(ByVal MinimumLength As String, ByVal Note As String)
+        SetInput("WAVEIN_MIC", 1.5, 30)
+        Start()
+        Form.txtVADNachlauf.Text = "1"
+        Form.txtMinLen.Text = MinimumLength
+        Form.txtNotizen.Text = Note
+        Form.trkVAD.Value = 100
+    End Sub
+
     Protected Sub Pump(ByVal Seconds As Double)
         Dim Until As Date = Now.AddSeconds(Seconds)
         Do

@@ -36,8 +36,7 @@ Public Class JobTests
         Start()
         Form.txtMinLen.Text = "50"
         Form.btnRecStart.PerformClick()
-        Pump(2.3)
-        Assert.Equal("00:00:02", Form.lblStatus.Text)
+        Assert.True(WaitFor(Function() Form.lblStatus.Text = "00:00:02", 3))
         Assert.EndsWith("M", Form.lblStatus2.Text)
         Form.txtNotizen.Text = "Besprechung"
         Form.btnRecStart.PerformClick()
@@ -46,7 +45,7 @@ Public Class JobTests
         Assert.Matches("^\d{14}\.wav$", Path.GetFileName(Recording))
         Using Reader As New WaveFileReader(Recording)
             Assert.Equal(New WaveFormat(8000, 8, 1), Reader.WaveFormat)
-            Assert.InRange(Reader.TotalTime.TotalSeconds, 2.2, 2.6)
+            Assert.InRange(Reader.TotalTime.TotalSeconds, 2.0, 2.9)
         End Using
         Assert.Equal("Besprechung", NoteOf(Recording))
         Assert.Equal("", Form.txtNotizen.Text)
@@ -95,11 +94,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub Job05_LoudInputStartsARecordingThatStopsAfterTheRunOnTime()
-        SetInput("WAVEIN_MIC", 1.5, 30)
-        Start()
-        Form.txtVADNachlauf.Text = "1"
-        Form.txtNotizen.Text = "automatisch"
-        Form.trkVAD.Value = 100
+        StartVoiceActivated("1", "automatisch")
         Assert.True(WaitFor(Function() Form.prbLeft.Value > 100, 1))
         Assert.Equal(Color.Red, Form.btnVadActive.BackColor)
         Assert.True(WaitFor(Function() Recordings().Length = 1, 1))

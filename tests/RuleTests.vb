@@ -6,12 +6,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub AutomaticRecordingShorterThanTheMinimumLengthIsDeletedWithoutNote()
-        SetInput("WAVEIN_MIC", 1.5, 30)
-        Start()
-        Form.txtVADNachlauf.Text = "1"
-        Form.txtMinLen.Text = "10"
-        Form.txtNotizen.Text = "kurz"
-        Form.trkVAD.Value = 100
+        StartVoiceActivated("10", "kurz")
         Assert.True(WaitFor(Function() Recordings().Length = 1, 1))
         Assert.True(WaitFor(Function() Form.pnlInputSelect.Enabled, 5))
         Assert.Empty(Directory.GetFiles(Path.Combine(Folder, "Aufnahmen")))
