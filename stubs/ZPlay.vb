@@ -289,8 +289,7 @@ Namespace libZPlay
 
         Public Sub GetPosition(ByRef Time As TStreamTime)
             If Input IsNot Nothing Then
-                CatchUp()
-                FillTime(Captured * 1000 \ Rate, Time)
+                FillTime(CapturedMs(), Time)
             Else
                 FillTime(CLng(Math.Floor(PlayPositionMs())), Time)
             End If
@@ -300,12 +299,16 @@ Namespace libZPlay
             Info.SamplingRate = Rate
             Info.ChannelNumber = Channels
             If Input IsNot Nothing Then
-                CatchUp()
-                FillTime(Captured * 1000 \ Rate, Info.Length)
+                FillTime(CapturedMs(), Info.Length)
             Else
                 FillTime(LengthMs, Info.Length)
             End If
         End Sub
+
+        Private Function CapturedMs() As Long
+            CatchUp()
+            Return Captured * 1000 \ Rate
+        End Function
 
         Private Sub FillTime(ByVal Ms As Long, ByRef Time As TStreamTime)
             Time.ms = CUInt(Ms)

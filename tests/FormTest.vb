@@ -131,12 +131,11 @@ Public MustInherit Class FormTest
         GetType(Control).GetMethod(Method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Target, New Object() {Args})
     End Sub
 
-    Protected Function Choose(ByVal Recording As String, ByVal Method As String) As ListViewItem
+    Protected Sub Choose(ByVal Recording As String, ByVal Method As String)
         Dim Item As ListViewItem = Form.lvwAufnahmen.Items.Cast(Of ListViewItem)().Single(Function(I) Path.GetFileName(I.Tag.ToString()) = Path.GetFileName(Recording))
         Item.Selected = True
         Raise(Form.lvwAufnahmen, Method, EventArgs.Empty)
-        Return Item
-    End Function
+    End Sub
 
     ''' <summary>
     ''' Closes the form as the user would, so that the settings are saved, and reads them back.

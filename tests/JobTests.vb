@@ -129,7 +129,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub Job07_ListShowsRecentRecordingsDeletesOldOnesAndLeavesOutBrokenOnes()
-        Dim Fresh As String = MakeRecording("20261201100000", 2, "frisch")
+        MakeRecording("20261201100000", 2, "frisch")
         Dim Aging As String = MakeRecording("20261201110000", 3, "alt")
         Dim Old As String = MakeRecording("20261201120000", 1, "zu alt")
         Dim Broken As String = Path.Combine(Folder, "Aufnahmen", "20261201130000.ogg")
@@ -231,7 +231,7 @@ Public Class JobTests
                     If Question.Text = "Aufzeichnung Löschen" Then
                         Timer.Stop()
                         Answered = True
-                        AllControls(Question).OfType(Of Button)().First(Function(B) B.Text = Answer.ToString()).PerformClick()
+                        Question.Controls.OfType(Of Button)().First(Function(B) B.Text = Answer.ToString()).PerformClick()
                     End If
                 Next
             End Sub
@@ -240,10 +240,6 @@ Public Class JobTests
         Timer.Dispose()
         Assert.True(Answered)
     End Sub
-
-    Private Shared Function AllControls(ByVal Parent As Control) As IEnumerable(Of Control)
-        Return Parent.Controls.Cast(Of Control)().SelectMany(Function(C) {C}.Concat(AllControls(C)))
-    End Function
 
     <Fact>
     Public Sub Job12_OnTopButtonTogglesItsPictureFollowsAndIsSaved()
