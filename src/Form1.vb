@@ -160,6 +160,16 @@ Public Class Form1
 
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         SettingsSave()
+        ' Voice activation stops first, so that no new recording starts; a running one is ended as
+        ' its own stop would end it, so its file and note are written.
+        TimerVU.Enabled = False
+        If RecIsManual Then
+            Dim Status As New TStreamStatus
+            Recorder.GetStatus(Status)
+            If Status.fPlay Then btnRecStart_Click(sender, e)
+        Else
+            RecStop()
+        End If
     End Sub
 
     ''' <summary>

@@ -32,7 +32,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job02_RecordButtonRecordsWithNoteAndKeepsAShortManualRecording()
+    Public Sub Job02_RecordButtonRecordsWithNoteAndKeepsAShortManualRecordingAlsoWhenTheWindowCloses()
         Start()
         Form.txtMinLen.Text = "50"
         Form.btnRecStart.PerformClick()
@@ -52,6 +52,13 @@ Public Class JobTests
         Dim Item As ListViewItem = Form.lvwAufnahmen.Items.Cast(Of ListViewItem)().Single()
         Assert.Equal("00:00:02", Item.SubItems(1).Text)
         Assert.Equal("Besprechung", Item.SubItems(2).Text)
+
+        Form.btnRecStart.PerformClick()
+        Pump(1.1)
+        Form.txtNotizen.Text = "beim Schließen"
+        CloseForm()
+        Dim Closed As String = Recordings().Single(Function(R) R <> Recording)
+        Assert.Equal("beim Schließen", NoteOf(Closed))
     End Sub
 
     <Fact>

@@ -14,6 +14,15 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub ClosingTheWindowEndsAnAutomaticRecordingWithItsNoteAndStartsNoOther()
+        StartVoiceActivated("0", "beim Schließen")
+        Assert.True(WaitFor(Function() Recordings().Length = 1, 1))
+        Pump(1.1)
+        CloseForm()
+        Assert.Equal("beim Schließen", NoteOf(Recordings().Single()))
+    End Sub
+
+    <Fact>
     Public Sub RunOnTimeNeverStopsAManualRecordingEvenWhenTheInputWasLoud()
         Start()
         Form.txtVADNachlauf.Text = "1"
