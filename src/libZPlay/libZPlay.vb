@@ -247,7 +247,7 @@ Namespace libZPlay
         supportSeparateLeftRightVolume = 8
         supportSync = 16
         supportSampleAccuratePosition = 32
-        supportDirectSound = 6
+        supportDirectSound = 64
     End Enum
 
     <StructLayoutAttribute(LayoutKind.Explicit, CharSet:=CharSet.Unicode)> _
