@@ -50,8 +50,8 @@ Public Class Form1
             My.Settings.Form1Height = Me.Height
             My.Settings.Form1Width = Me.Width
         End If
-        ' On Windows a minimized window lies off-screen, so its location is not stored.
-        If Me.WindowState <> FormWindowState.Minimized Then My.Settings.Form1LastPosition = Me.Location
+        ' On Windows a minimized window lies off-screen, so the location it is restored to is stored.
+        My.Settings.Form1LastPosition = If(Me.WindowState = FormWindowState.Minimized, Me.RestoreBounds.Location, Me.Location)
         My.Settings.MasterVolume = trkVolume.Value
         My.Settings.Form1TopMost = Me.TopMost
 
