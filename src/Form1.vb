@@ -163,7 +163,7 @@ Public Class Form1
         SettingsSave()
         ' Voice activation stops first, so that no new recording starts; a running one is ended as
         ' its own stop would end it, so its file and note are written.
-        TimerVU.Enabled = False
+        StopRecorderVAD()
         If RecIsManual Then
             Dim Status As New TStreamStatus
             Recorder.GetStatus(Status)
