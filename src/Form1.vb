@@ -281,7 +281,7 @@ Public Class Form1
         ' leaves the timer off.
         RecFile = RecOutFile
 
-        Dim StreamForm As New TStreamFormat()
+        Dim StreamForm As TStreamFormat
 
         If RecFormat = "ogg" Then
             StreamForm = TStreamFormat.sfOgg
@@ -348,7 +348,7 @@ Public Class Form1
 
         RecFile = RecOutFile
 
-        Dim StreamForm As New TStreamFormat()
+        Dim StreamForm As TStreamFormat
 
         If RecFormat = "ogg" Then
             StreamForm = TStreamFormat.sfOgg
@@ -444,7 +444,7 @@ Public Class Form1
                 If StreamTime.hms.millisecond < TimerRecorder.Interval Then
                     Dim FileLen As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(RecFile)
                     ' 1048576 bytes count as one M here; 480000 bytes show as "0.46M".
-                    lblStatus2.Text = Format(FileLen.Length / CType(1048576, Double), "0.00") & "M"
+                    lblStatus2.Text = Format(FileLen.Length / 1048576, "0.00") & "M"
                     FileLen = Nothing
                 End If
             End If
@@ -453,7 +453,7 @@ Public Class Form1
                 If StreamTime.hms.second Mod 5 = 0 Then
                     If StreamTime.hms.millisecond < TimerRecorder.Interval Then
                         Dim FileLen As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(RecFile)
-                        lblStatus2.Text = Format(FileLen.Length / CType(1048576, Double), "0.00") & "M"
+                        lblStatus2.Text = Format(FileLen.Length / 1048576, "0.00") & "M"
                         FileLen = Nothing
                     End If
                 End If
@@ -462,7 +462,7 @@ Public Class Form1
                 If StreamTime.hms.second Mod 20 = 0 Then
                     If StreamTime.hms.millisecond < TimerRecorder.Interval Then
                         Dim FileLen As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(RecFile)
-                        lblStatus2.Text = Format(FileLen.Length / CType(1048576, Double), "0.00") & "M"
+                        lblStatus2.Text = Format(FileLen.Length / 1048576, "0.00") & "M"
                         FileLen = Nothing
                     End If
                 End If
