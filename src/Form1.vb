@@ -804,15 +804,15 @@ Public Class Form1
             Player.GetStatus(Status)
 
             Dim CurPosition As New TStreamTime
-            Dim MinPosition As New TStreamTime
+            Dim SeekPosition As New TStreamTime
             Dim info As New TStreamInfo()
             Player.GetStreamInfo(info)
 
-            MinPosition.ms = CUInt(info.Length.ms * trkPos.Value / 100)
+            SeekPosition.ms = CUInt(info.Length.ms * trkPos.Value / 100)
 
             ' Seeks on every value change while dragging; MouseUp seeks once more to the final
             ' value.
-            Player.Seek(TTimeFormat.tfMillisecond, MinPosition, TSeekMethod.smFromBeginning)
+            Player.Seek(TTimeFormat.tfMillisecond, SeekPosition, TSeekMethod.smFromBeginning)
 
             Player.GetPosition(CurPosition)
             lblPlayStatus.Text = Format(CurPosition.hms.hour, "00") & ":" & Format(CurPosition.hms.minute, "00") & ":" & Format(CurPosition.hms.second, "00")
