@@ -8,7 +8,7 @@ Public Class JobTests
     Inherits FormTest
 
     <Fact>
-    Public Sub Job01_StartOpensWindowLoadsSettingsAndMakesFolder()
+    Public Sub StartOpensWindowLoadsSettingsAndMakesFolder()
         Settings.Form1TopMost = True
         Settings.RbnLine = True
         Settings.RbnMic = False
@@ -32,7 +32,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job02_RecordButtonRecordsWithNoteAndKeepsAShortManualRecordingAlsoWhenTheWindowCloses()
+    Public Sub RecordButtonRecordsWithNoteAndKeepsAShortManualRecordingAlsoWhenTheWindowCloses()
         Start()
         Form.txtMinLen.Text = "50"
         Form.btnRecStart.PerformClick()
@@ -62,7 +62,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job03_CtrlOAndCtrlWChooseTheFormat()
+    Public Sub CtrlOAndCtrlWChooseTheFormat()
         Start()
         PressCtrl(Keys.O)
         Assert.Equal("Aufnahme (ogg)", Form.grpAufnahme.Text)
@@ -77,7 +77,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job04_InputChoosesWhatIsRecordedIsLockedWhileRecordingAndSaved()
+    Public Sub InputChoosesWhatIsRecordedIsLockedWhileRecordingAndSaved()
         SetInput("WAVEIN_LINE", 30, 0)
         SetInput("WAVEIN_MIC", 0, 30)
         Start()
@@ -100,7 +100,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job05_LoudInputStartsARecordingThatStopsAfterTheRunOnTime()
+    Public Sub LoudInputStartsARecordingThatStopsAfterTheRunOnTime()
         StartVoiceActivated("1", "automatisch")
         Assert.True(WaitFor(Function() Form.prbLeft.Value > 100, 1))
         Assert.Equal(Color.Red, Form.btnVadActive.BackColor)
@@ -120,7 +120,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job06_RunOnTimeAndMinimumLengthTakeOneToHundred()
+    Public Sub RunOnTimeAndMinimumLengthTakeOneToHundred()
         Start()
         For Each Entry In {("1", 1), ("100", 100), ("42", 42), ("0", 0), ("101", 0), ("-3", 0), ("abc", 0), ("", 0)}
             Form.txtVADNachlauf.Text = Entry.Item1
@@ -135,7 +135,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job07_ListShowsRecentRecordingsDeletesOldOnesAndLeavesOutBrokenOnes()
+    Public Sub ListShowsRecentRecordingsDeletesOldOnesAndLeavesOutBrokenOnes()
         MakeRecording("20261201100000", 2, "frisch")
         Dim Aging As String = MakeRecording("20261201110000", 3, "alt")
         Dim Old As String = MakeRecording("20261201120000", 1, "zu alt")
@@ -162,7 +162,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job08_ClickShowsARecordingAndItsMultiLineNoteDoubleClickPlaysIt()
+    Public Sub ClickShowsARecordingAndItsMultiLineNoteDoubleClickPlaysIt()
         Start()
         Dim Note As String = "Zeile 1" & vbCrLf & "Zeile 2"
         Dim Recording As String = Record(2.2, Note)
@@ -176,7 +176,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job09_PlayPauseResumeSeekAndStop()
+    Public Sub PlayPauseResumeSeekAndStop()
         Dim Recording As String = MakeRecording("20261201100000", 10, "")
         Start()
         Choose(Recording, "OnClick")
@@ -204,7 +204,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job10_VolumeSliderSetsThePlayersVolumeAndIsSaved()
+    Public Sub VolumeSliderSetsThePlayersVolumeAndIsSaved()
         Start()
         Form.trkVolume.Value = 40
         Dim Player As Object = GetType(Form1).GetField("Player", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Form)
@@ -214,7 +214,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job11_DeleteAsksThenDeletesRecordingAndNote()
+    Public Sub DeleteAsksThenDeletesRecordingAndNote()
         Dim Recording As String = MakeRecording("20261201100000", 1, "weg")
         Start()
         Choose(Recording, "OnClick")
@@ -249,7 +249,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job12_OnTopButtonTogglesItsPictureFollowsAndIsSaved()
+    Public Sub OnTopButtonTogglesItsPictureFollowsAndIsSaved()
         Start()
         Dim Picture As Image = Form.btnOnTop.Image
         Form.btnOnTop.PerformClick()
@@ -260,7 +260,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job13_SettingsAreSavedOnCloseAndLoadedAtNextStartAfterTheUpgrade()
+    Public Sub SettingsAreSavedOnCloseAndLoadedAtNextStartAfterTheUpgrade()
         Settings.CallSettingsUpgrade = True
         Settings.Save()
         Start()
